@@ -51,7 +51,7 @@ Public Class WebForm1
     Private Sub MessageDialog_DesignTime_CatchResponse1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MessageDialog_DesignTime_CatchResponse1.Click
         ' Buttons, icon and message are assigned before Open so this opening shows them.
         Me.MessageDialog1.Buttons = PririRo.WebDialogs.MessageButtonConfig.YesNo
-        Me.MessageDialog1.Icon = PririRo.WebDialogs.DialogIcon.Question
+        Me.MessageDialog1.Icon = PririRo.WebDialogs.DialogIcon.Confirm
         Me.MessageDialog1.Message = "Would you like to save your changes?"
         ' The number passed to Open comes back as e.Code in DialogClosed. It must match a Case in
         ' MessageDialog1_Close.
