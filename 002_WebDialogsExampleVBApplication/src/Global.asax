@@ -1,0 +1,1 @@
+<%@ Application Inherits="WebDialogs_Example_VB_Application.Global" %>
