@@ -42,8 +42,10 @@ function WebDialogPage_Load()
 			return input.value;
 		if (byId('dropdown'))
 			return list.value;
+		if (!list)
+			return null;
 		var chosen = [];
-		for (var i = 0; list && i < list.options.length; i++)
+		for (var i = 0; i < list.options.length; i++)
 			if (list.options[i].selected)
 				chosen.push(list.options[i].value);
 		return chosen.length ? chosen.join('`') : null;

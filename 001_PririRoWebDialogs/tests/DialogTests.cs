@@ -1,3 +1,4 @@
+using System.ComponentModel;
 using System.Web.UI;
 using Xunit;
 
@@ -10,6 +11,12 @@ namespace PririRo.WebDialogs.Tests
 		static void Answer(Control dialog, string response)
 		{
 			((IPostBackEventHandler)dialog).RaisePostBackEvent(response);
+		}
+
+		[Fact]
+		public void ConstructingADialogThrowsTheLicenceException()
+		{
+			Assert.Throws<LicenseException>(() => new MessageDialog());
 		}
 
 		[Fact]

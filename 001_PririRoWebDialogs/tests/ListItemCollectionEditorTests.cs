@@ -13,12 +13,6 @@ namespace PririRo.WebDialogs.Tests
 	public class ListItemCollectionEditorTests
 	{
 		[Fact]
-		public void ConstructingADialogThrowsTheLicenceException()
-		{
-			Assert.Throws<LicenseException>(() => new MessageDialog());
-		}
-
-		[Fact]
 		public void OkReturnsTheEditedItems()
 		{
 			var seen = new List<string>();
