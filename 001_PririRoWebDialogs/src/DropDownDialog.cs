@@ -125,9 +125,8 @@ namespace PririRo.WebDialogs
 			MessageBoxURL.Append("&codevisibility=");
 			MessageBoxURL.Append(this.CodeVisibility.ToString());		
 			MessageBoxURL.Append("&items=");
-			// The items string is appended exactly as the list editor stored it and stays the last
-			// parameter.
-			MessageBoxURL.Append(this.Items.ToString());			
+			// The items string is encoded as the message is, and stays the last parameter.
+			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items.ToString()).Replace("'", "%27"));			
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			NameValueCollection EditorFeatures = GetFeatures(this.Message);

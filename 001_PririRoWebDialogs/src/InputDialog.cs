@@ -125,8 +125,8 @@ namespace PririRo.WebDialogs
 			MessageBoxURL.Append("&codevisibility=");
 			MessageBoxURL.Append(this.CodeVisibility.ToString());	
 			MessageBoxURL.Append("&defaultinput=");
-			// DefaultInput is the last query parameter and is appended as stored.
-			MessageBoxURL.Append(this.DefaultInput.ToString());
+			// DefaultInput is the last query parameter and is encoded as the message is.
+			MessageBoxURL.Append(HttpUtility.UrlEncode(this.DefaultInput.ToString()).Replace("'", "%27"));
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			NameValueCollection EditorFeatures = GetFeatures(this.Message);

@@ -49,6 +49,7 @@ namespace PririRo.WebDialogs
 							// Set the new return value
 							pValue = ListItemCollectionEditor.ListItems;
 						}
+						ListItemCollectionEditor.Dispose();
 
 						// Return the new value
 						return pValue;

@@ -23,8 +23,8 @@ namespace PririRo.WebDialogs
 		private System.Windows.Forms.Button btnSort;
 
 		/// <summary>
-		/// Loads a semicolon-separated string into the list box, one item per segment. Expects a
-		/// non-null string.
+		/// Loads a semicolon-separated string into the list box, one item per segment. A null
+		/// string loads no items.
 		/// </summary>
 		public ListItemCollectionEditorForm (string pListItemsString)
 		{
@@ -33,7 +33,7 @@ namespace PririRo.WebDialogs
 			int i;
 
 			// fill our list with the ListItems
-			if (pListItemsString.Length > 0)
+			if (pListItemsString != null && pListItemsString.Length > 0)
 			{
 				// Consecutive semicolons give empty items, and spaces around items are kept. The
 				// length check exists because splitting an empty string yields one empty item.
@@ -326,20 +326,21 @@ namespace PririRo.WebDialogs
 			return;
 		}
 		/// <summary>
-		/// SortedList orders by the items' default comparer and rejects duplicate keys.
+		/// Orders the items by their default comparer; repeated items are kept.
 		/// </summary>
 		private void btnSort_Click(object sender, System.EventArgs e)
 		{
 			int i;
-			SortedList lSortedList = new SortedList();
+			ArrayList lSortedList = new ArrayList();
 			for(i = 0; i < (lbxListItems.Items.Count); i++)
 			{
-				lSortedList.Add(lbxListItems.Items[i], lbxListItems.Items[i]);
+				lSortedList.Add(lbxListItems.Items[i]);
 			}
+			lSortedList.Sort();
 			lbxListItems.Items.Clear();
 			for(i = 0; i < (lSortedList.Count); i++)
 			{
-				lbxListItems.Items.Add(lSortedList.GetByIndex(i));
+				lbxListItems.Items.Add(lSortedList[i]);
 			}
 		}
 

@@ -145,8 +145,8 @@ namespace PririRo.WebDialogs
 			if (!Page.IsStartupScriptRegistered(mScriptKey))
 			{
 				// This is registered only when no startup script already holds mScriptKey. Open
-				// uses the same key, so when Open runs before PreRender this init block is not
-				// registered for that page.
+				// registers under a key of its own dialog, so this init block is registered whether
+				// or not a dialog was opened before PreRender.
 				Page.RegisterStartupScript(mScriptKey, "<script language='javascript' type='text/javascript' >"
 					+ "<!--" + "WebDialog_Init();" + "//-->" + "</script>");
 			}
@@ -248,9 +248,9 @@ namespace PririRo.WebDialogs
 		{
 			// The code is stored before the script is built, so the open URL carries the new code.
 			Code = pCode;
-			// RegisterStartupScript ignores a key that is already registered, so only the first
-			// Open in a request takes effect.
-			Page.RegisterStartupScript( mScriptKey, "<script language='javascript' type='text/javascript'>\r\n" + 
+			// RegisterStartupScript ignores a key that is already registered, and the key holds the
+			// dialog's client id, so only the first Open of each dialog in a request takes effect.
+			Page.RegisterStartupScript( mScriptKey + "." + ClientID, "<script language='javascript' type='text/javascript'>\r\n" + 
 				"<!--\r\n" + GetWebDialogOpenScript() + ";\r\n" + "// -->\r\n" + "</script>" );			
 		}
 
@@ -259,7 +259,7 @@ namespace PririRo.WebDialogs
 		/// </summary>
 		public void Open()
 		{
-			Page.RegisterStartupScript( mScriptKey, "<script language='javascript' type='text/javascript'>\r\n" + 
+			Page.RegisterStartupScript( mScriptKey + "." + ClientID, "<script language='javascript' type='text/javascript'>\r\n" + 
 				"<!--\r\n" + GetWebDialogOpenScript() + ";\r\n" + "// -->\r\n" + "</script>" );			
 		}
 		#endregion

@@ -44,11 +44,11 @@ namespace PririRo.WebDialogs.Tests
 		{
 			InputDialog dialog = Unlicensed.InPage<InputDialog>("InputDialog1");
 			dialog.Message = "Your name?";
-			dialog.DefaultInput = "Jones";
+			dialog.DefaultInput = "Jones & Sons";
 			dialog.CodeVisibility = CodeVisible.hidden;
 			dialog.Open(7);
 			Assert.Contains("WebDialogInputPage.htm?message=Your+name%3f\\u0026icon=Confirm\\u0026buttons=OKCancel"
-				+ "\\u0026code=7\\u0026codevisibility=hidden\\u0026defaultinput=Jones'", Unlicensed.Rendered(dialog, Startup));
+				+ "\\u0026code=7\\u0026codevisibility=hidden\\u0026defaultinput=Jones+%26+Sons'", Unlicensed.Rendered(dialog, Startup));
 
 			InputDialogEventArgs closed = null;
 			dialog.DialogClosed += (sender, e) => closed = e;
@@ -60,10 +60,10 @@ namespace PririRo.WebDialogs.Tests
 		public void DropDownDialogOpensItsPageAndRaisesTheParsedAnswer()
 		{
 			DropDownDialog dialog = Unlicensed.InPage<DropDownDialog>("DropDownDialog1");
-			dialog.Items = "Ohio;Utah";
+			dialog.Items = "Ohio;New York";
 			dialog.Open(3);
 			Assert.Contains("WebDialogDropDownPage.htm?message=\\u0026icon=Confirm\\u0026buttons=OKCancel\\u0026code=3"
-				+ "\\u0026codevisibility=visible\\u0026items=Ohio;Utah'", Unlicensed.Rendered(dialog, Startup));
+				+ "\\u0026codevisibility=visible\\u0026items=Ohio%3bNew+York'", Unlicensed.Rendered(dialog, Startup));
 
 			DropDownDialogEventArgs closed = null;
 			dialog.DialogClosed += (sender, e) => closed = e;
@@ -79,7 +79,7 @@ namespace PririRo.WebDialogs.Tests
 			dialog.SelectType = ListBoxSelectType.Multiple;
 			dialog.Open(4001);
 			Assert.Contains("WebDialogListBoxPage.htm?message=\\u0026icon=Confirm\\u0026buttons=OKCancel\\u0026code=4001"
-				+ "\\u0026codevisibility=visible\\u0026selecttype=Multiple\\u0026items=Ohio;Utah', 'ListBoxDialog1', "
+				+ "\\u0026codevisibility=visible\\u0026selecttype=Multiple\\u0026items=Ohio%3bUtah', 'ListBoxDialog1', "
 				+ "'dialogHeight:249px;", Unlicensed.Rendered(dialog, Startup));
 
 			ListBoxDialogEventArgs closed = null;
@@ -120,13 +120,20 @@ namespace PririRo.WebDialogs.Tests
 		}
 
 		[Fact]
-		public void AnOpenedDialogHasNoInitCall()
+		public void DialogsOpenedBeforePreRenderAllOpenAndTheInitCallStays()
 		{
 			MessageDialog dialog = Unlicensed.InPage<MessageDialog>("MessageDialog1");
+			InputDialog other = Unlicensed.Dialog<InputDialog>();
+			other.ID = "InputDialog1";
+			dialog.Page.Controls.Add(other);
 			dialog.Open();
+			other.Open(7);
 			Unlicensed.PreRender(dialog);
-			Assert.Contains("WebDialog_Open(", Unlicensed.Rendered(dialog, Startup));
-			Assert.DoesNotContain("WebDialog_Init", Unlicensed.Rendered(dialog, Startup));
+			Unlicensed.PreRender(other);
+			string rendered = Unlicensed.Rendered(dialog, Startup);
+			Assert.Contains("', 'MessageDialog1', '", rendered);
+			Assert.Contains("', 'InputDialog1', '", rendered);
+			Assert.Contains("WebDialog_Init();", rendered);
 		}
 	}
 }

@@ -47,6 +47,18 @@ namespace PririRo.WebDialogs.Tests
 		}
 
 		[Fact]
+		public void ANullValueOpensEmptyAndRepeatedItemsSort()
+		{
+			var host = new EditorHost(Unlicensed.Dialog<DropDownDialog>(), form =>
+			{
+				Field<Button>(form, "btnSort").PerformClick();
+				Field<Button>(form, "btnOK").PerformClick();
+			});
+			Assert.Equal("", new ListItemCollectionEditor().EditValue(host, host, null));
+			Assert.Equal(";;a;b", new ListItemCollectionEditor().EditValue(host, host, "b;;a;"));
+		}
+
+		[Fact]
 		public void CancelKeepsTheOldValue()
 		{
 			var host = new EditorHost(Unlicensed.Dialog<ListBoxDialog>(), form =>

@@ -74,8 +74,8 @@ Public Class WebForm1
 
             Case 1001S
                 ' e.Button holds the clicked button's caption and is compared as text.
-                If e.Button = "OK" Then
-                Else 'Cancel chosen
+                If e.Button = "Yes" Then
+                Else 'No chosen
                 End If
 
             Case 9000S
