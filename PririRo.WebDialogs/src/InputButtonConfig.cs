@@ -16,11 +16,5 @@ namespace PririRo.WebDialogs
 		OK = 0,
 		OKCancel = 1
 	}
-
-	public enum ListBoxSelectType
-	{
-		Single = 0,
-		Multiple = 1
-	}
 	
 }
