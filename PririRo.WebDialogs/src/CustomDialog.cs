@@ -117,8 +117,8 @@ namespace PririRo.WebDialogs
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			// This override does not use the message argument.
-			NameValueCollection EditorFeatures = GetFeatures("");
-			return base.GetWebDialogOpenScript(TempMessageBoxURL, EditorFeatures);
+			NameValueCollection DialogFeatures = GetFeatures("");
+			return base.GetWebDialogOpenScript(TempMessageBoxURL, DialogFeatures);
 		}
 
 		/// <summary>

@@ -129,8 +129,8 @@ namespace PririRo.WebDialogs
 			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items.ToString()).Replace("'", "%27"));			
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
-			NameValueCollection EditorFeatures = GetFeatures(this.Message);
-			return base.GetWebDialogOpenScript(TempMessageBoxURL, EditorFeatures);
+			NameValueCollection DialogFeatures = GetFeatures(this.Message);
+			return base.GetWebDialogOpenScript(TempMessageBoxURL, DialogFeatures);
 		}
 
 		/// <summary>

@@ -13,7 +13,7 @@ namespace PririRo.WebDialogs
 	/// </summary>
 	public class ListItemCollectionEditor : System.Drawing.Design.UITypeEditor 
 	{
-		IWindowsFormsEditorService zEditorService = null;
+		IWindowsFormsEditorService mEditorService = null;
 		
 		public ListItemCollectionEditor()
 		{
@@ -34,22 +34,22 @@ namespace PririRo.WebDialogs
 				if (pContext.Instance is DropDownDialog || pContext.Instance is ListBoxDialog)
 				{
 					// Store the edit service for showing the editor form
-					zEditorService = (IWindowsFormsEditorService)pProvider.GetService(typeof(IWindowsFormsEditorService));
+					mEditorService = (IWindowsFormsEditorService)pProvider.GetService(typeof(IWindowsFormsEditorService));
 					// Without the Windows Forms editor service no form can be shown, so the value
 					// is returned as it is. The value is cast to string, so it must be a string or
 					// null. Any result other than OK keeps the old value.
-					if (zEditorService != null)
+					if (mEditorService != null)
 					{
 						// Pass in the property value
-						ListItemCollectionEditorForm ListItemCollectionEditor = new ListItemCollectionEditorForm((string)pValue);
+						ListItemCollectionEditorForm EditorForm = new ListItemCollectionEditorForm((string)pValue);
 
 						// Open the edit form to edit the value
-						if (zEditorService.ShowDialog(ListItemCollectionEditor) == System.Windows.Forms.DialogResult.OK)
+						if (mEditorService.ShowDialog(EditorForm) == System.Windows.Forms.DialogResult.OK)
 						{
 							// Set the new return value
-							pValue = ListItemCollectionEditor.ListItems;
+							pValue = EditorForm.ListItems;
 						}
-						ListItemCollectionEditor.Dispose();
+						EditorForm.Dispose();
 
 						// Return the new value
 						return pValue;

@@ -92,7 +92,7 @@ Public Class WebForm1
 
     Private Sub InputDialog_Close(ByVal sender As Object, ByVal e As PririRo.WebDialogs.InputDialogEventArgs) Handles InputDialog1.DialogClosed
         ' The clicked button, the caller's code and the entered text are all read from e.
-        Dim intButton As String = e.Button
+        Dim strButton As String = e.Button
         Dim intCode As Int16 = e.Code
         Dim InputDialogValue As String = e.InputValue
     End Sub
@@ -101,7 +101,7 @@ Public Class WebForm1
     End Sub
 
     Private Sub DropDownDialog1_Close(ByVal sender As Object, ByVal e As PririRo.WebDialogs.DropDownDialogEventArgs) Handles DropDownDialog1.DialogClosed
-        Dim intButton As String = e.Button
+        Dim strButton As String = e.Button
         Dim intCode As Int16 = e.Code
         Dim DropDownDialogValue As String = e.DropDownValue
     End Sub
