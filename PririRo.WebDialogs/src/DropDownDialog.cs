@@ -126,7 +126,7 @@ namespace PririRo.WebDialogs
 			MessageBoxURL.Append(this.CodeVisibility.ToString());		
 			MessageBoxURL.Append("&items=");
 			// The items string is encoded as the message is, and stays the last parameter.
-			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items.ToString()).Replace("'", "%27"));			
+			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items).Replace("'", "%27"));			
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			NameValueCollection DialogFeatures = GetFeatures(this.Message);

@@ -126,7 +126,7 @@ namespace PririRo.WebDialogs
 			MessageBoxURL.Append(this.CodeVisibility.ToString());	
 			MessageBoxURL.Append("&defaultinput=");
 			// DefaultInput is the last query parameter and is encoded as the message is.
-			MessageBoxURL.Append(HttpUtility.UrlEncode(this.DefaultInput.ToString()).Replace("'", "%27"));
+			MessageBoxURL.Append(HttpUtility.UrlEncode(this.DefaultInput).Replace("'", "%27"));
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			NameValueCollection DialogFeatures = GetFeatures(this.Message);

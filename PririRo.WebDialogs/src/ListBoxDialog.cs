@@ -149,7 +149,7 @@ namespace PririRo.WebDialogs
 			// items, which stay last.
 			MessageBoxURL.Append(this.SelectType.ToString());	
 			MessageBoxURL.Append("&items=");
-			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items.ToString()).Replace("'", "%27"));			
+			MessageBoxURL.Append(HttpUtility.UrlEncode(this.Items).Replace("'", "%27"));			
 			String TempMessageBoxURL = ResolveUrl(MessageBoxURL.ToString());
 
 			NameValueCollection DialogFeatures = GetFeatures(this.Message);

@@ -2,7 +2,7 @@ using System;
 
 namespace PririRo.WebDialogs
 {
-	public class ListItem : object
+	public class ListItem
 	{
 
 		/// <summary>

@@ -37,12 +37,11 @@ namespace PririRo.WebDialogs
 			{
 				// Consecutive semicolons give empty items, and spaces around items are kept. The
 				// length check exists because splitting an empty string yields one empty item.
-				lListItems = pListItemsString.Split(System.Convert.ToChar(";"));
+				lListItems = pListItemsString.Split(';');
 			}
 			else
 			{
-				string[] p = {};
-				lListItems = p;
+				lListItems = new string[0];
 			}
 			for (i=0; i< lListItems.Length; i++)
 			{
@@ -207,7 +206,7 @@ namespace PririRo.WebDialogs
 		private void txtAdd_KeyPress(object sender, KeyPressEventArgs e)
 		{
 			// add to the list box on a CR
-			if (e.KeyChar == (char)13)
+			if (e.KeyChar == (char)Keys.Enter)
 			{
 				// Marking the key handled keeps the TextBox from processing the Enter character
 				// itself.

@@ -16,7 +16,7 @@ namespace PririRo.WebDialogs
 		/// </summary>
 		public void Add(ListItem pListItem)
 		{
-			((System.Collections.IList)this).Add(pListItem);
+			List.Add(pListItem);
 		} // Public Void Add
 
 		/// <summary>
@@ -24,7 +24,7 @@ namespace PririRo.WebDialogs
 		/// </summary>
 		public void Remove(ListItem pListItem)
 		{
-			((System.Collections.IList)this).Remove(pListItem);
+			List.Remove(pListItem);
 		} // Public Void Remove
 
 
@@ -32,7 +32,7 @@ namespace PririRo.WebDialogs
 		{
 			get
 			{
-				return (ListItem) ((System.Collections.IList)this)[pIndex];
+				return (ListItem) List[pIndex];
 			} // End Get
 		} // Public Get
 

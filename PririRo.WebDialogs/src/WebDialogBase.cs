@@ -178,10 +178,9 @@ namespace PririRo.WebDialogs
 			WebDialogOpenScript.Append("', '");
 
 			//build the features list 
-			bool FirstFeature = false;
 			// This tracks the first feature so ";" goes only between entries, e.g.
 			// "dialogHeight:132px;dialogWidth:303px;center:yes".
-			FirstFeature = true;
+			bool FirstFeature = true;
 			foreach (String FeatureKey in pFeatures.AllKeys)
 			{
 				if (!FirstFeature)

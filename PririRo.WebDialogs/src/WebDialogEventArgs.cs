@@ -48,7 +48,7 @@ namespace PririRo.WebDialogs
 				mButton = "";
 				return;
 			}
-			string[] lArgs = pResponse.Split(Convert.ToChar("~"));
+			string[] lArgs = pResponse.Split('~');
 			this.mCode = Convert.ToInt16(lArgs[0]);		
 			this.mButton = lArgs[1];	
 		}
@@ -109,7 +109,7 @@ namespace PririRo.WebDialogs
 				mButton = "";
 				return;
 			}
-			string[] lArgs = pResponse.Split(Convert.ToChar("~"));
+			string[] lArgs = pResponse.Split('~');
 			this.mCode = Convert.ToInt16(lArgs[0]);		
 			this.mButton = lArgs[1];
 			this.mInputValue = lArgs[2];
@@ -172,7 +172,7 @@ namespace PririRo.WebDialogs
 				mButton = "";
 				return;
 			}
-			string[] lArgs = pResponse.Split(Convert.ToChar("~"));
+			string[] lArgs = pResponse.Split('~');
 			this.mCode = Convert.ToInt16(lArgs[0]);		
 			this.mButton = lArgs[1];
 			this.mDropDownValue = lArgs[2];			
@@ -235,12 +235,12 @@ namespace PririRo.WebDialogs
 				mButton = "";
 				return;
 			}
-			string[] lArgs = pResponse.Split(Convert.ToChar("~"));
+			string[] lArgs = pResponse.Split('~');
 			this.mCode = Convert.ToInt16(lArgs[0]);		
 			this.mButton = lArgs[1];
 			if (lArgs.Length == 3)
 			{
-				this.mListBoxValues = lArgs[2].Split(Convert.ToChar("`"));
+				this.mListBoxValues = lArgs[2].Split('`');
 			}
 		}
 	}

@@ -174,8 +174,8 @@ Public Class WebForm1
         ' The custom form returns one string with its fields joined by "~". For example,
         ' "Smith~42~Yes" splits into three values. An empty response yields one empty string, and
         ' adjacent tildes yield empty entries.
-        Dim strResponse As String = e.Response.ToString()
-        Dim strSplit As Char() = {Convert.ToChar("~")}
+        Dim strResponse As String = e.Response
+        Dim strSplit As Char() = {"~"c}
         Dim values() As String = strResponse.Split(strSplit)
 
     End Sub
